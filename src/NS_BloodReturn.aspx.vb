@@ -158,6 +158,23 @@ Public Class NS_BloodReturn
     End Function
 
     ''' <summary>
+    ''' Mono's HtmlSelect drops the options that the page declares when it is data-bound, where .NET
+    ''' Framework keeps them: each bag row's condition options are noted when the row is built and put
+    ''' back after its binding.
+    ''' </summary>
+    Dim _conditionOptions As ListItem()
+
+    Protected Sub rptReturnedBags_ItemCreated(sender As Object, e As RepeaterItemEventArgs) Handles rptReturnedBags.ItemCreated
+        Dim condition As HtmlSelect = TryCast(e.Item.FindControl("cmbBagCondition"), HtmlSelect)
+        If condition IsNot Nothing Then _conditionOptions = condition.Items.Cast(Of ListItem)().ToArray()
+    End Sub
+
+    Protected Sub rptReturnedBags_ItemDataBound(sender As Object, e As RepeaterItemEventArgs) Handles rptReturnedBags.ItemDataBound
+        Dim condition As HtmlSelect = TryCast(e.Item.FindControl("cmbBagCondition"), HtmlSelect)
+        If condition IsNot Nothing AndAlso condition.Items.Count = 0 Then condition.Items.AddRange(_conditionOptions)
+    End Sub
+
+    ''' <summary>
     ''' Every row is reset first, so only the clicked row stays highlighted.
     ''' </summary>
     Protected Sub rptBloodIssue_ItemCommand(source As Object, e As RepeaterCommandEventArgs) Handles rptBloodIssue.ItemCommand
