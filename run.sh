@@ -11,7 +11,7 @@ MODE=${1:-start}
 PG_PORT=54329 SITE_PORT=8089 FASTCGI_PORT=9089
 
 need=()
-for package in curl mono-devel postgresql mono-fastcgi-server4 nginx-light; do
+for package in curl mono-devel postgresql mono-fastcgi-server4 nginx-light chromium chromium-driver; do
     dpkg -s "$package" >/dev/null 2>&1 || need+=("$package")
 done
 if [ ${#need[@]} -gt 0 ]; then
@@ -37,12 +37,22 @@ su postgres -c "$PGBIN/pg_ctl start -w -D $RUN/pg -l $RUN/pg/server.log -o '-p $
 psql -q -h 127.0.0.1 -p $PG_PORT -U postgres -c 'CREATE DATABASE bloodbank'
 psql -q -h 127.0.0.1 -p $PG_PORT -U postgres -d bloodbank -v ON_ERROR_STOP=1 -f src/db/schema.sql -f src/db/sample.sql
 
-# The site: src/site, with the page's and the sign-in stand-in's assemblies in bin/.
+# The site: src/site, with the page's and the sign-in stand-in's assemblies in bin/, and the
+# browser libraries from npm at the paths that the page links.
 dotnet build -nologo -v q src/App.vbproj
 dotnet build -nologo -v q stubs/SignIn.vbproj
+npm ci --no-audit --no-fund >/dev/null
 mkdir -p "$RUN/nginx"
 cp -r src/site "$RUN/site"
 cp src/bin/Debug/net48/*.dll stubs/bin/Debug/net48/SignIn.dll "$RUN/site/bin/"
+mkdir -p "$RUN/site/Scripts" "$RUN/site/jqueryui/css"
+cp node_modules/jquery/dist/jquery.min.js node_modules/jquery-ui-dist/jquery-ui.min.js \
+    node_modules/jquery-datetimepicker/build/jquery.datetimepicker.full.min.js \
+    node_modules/datatables.net/js/dataTables.min.js "$RUN/site/Scripts/"
+cp -r node_modules/jquery-ui-themes/themes/cupertino "$RUN/site/jqueryui/css/"
+cp node_modules/jquery-ui-themes/themes/cupertino/jquery-ui.min.css "$RUN/site/jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css"
+cp node_modules/jquery-datetimepicker/build/jquery.datetimepicker.min.css "$RUN/site/CSS/jquery.datetimepicker.css"
+cp node_modules/datatables.net-dt/css/dataTables.dataTables.min.css "$RUN/site/CSS/jquery-DT-pagination.css"
 fastcgi-mono-server4 /applications=/:"$RUN/site/" /socket=tcp:127.0.0.1:$FASTCGI_PORT >"$RUN/fastcgi.log" 2>&1 &
 FASTCGI=$!
 cat >"$RUN/nginx.conf" <<END
