@@ -1,6 +1,5 @@
 Imports Cylaza.Sysatro.CAS.Core
 Imports Cylaza.Sysatro.CAS.Domain
-Imports Npgsql
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
