@@ -93,9 +93,9 @@ Public Class NS_BloodReturn
                     BloodRtn.BRC_STATUS = DirectCast(.Items(i).FindControl("cmbBagCondition"), HtmlSelect).Value
 
                     ' Wastage is read only for condition "SC" and is 0 otherwise. Empty or
-                    ' non-numeric text there makes CDbl throw, which aborts the whole save.
+                    ' non-numeric text there is also taken as 0.
                     If DirectCast(.Items(i).FindControl("cmbBagCondition"), HtmlSelect).Value = "SC" Then
-                        BloodRtn.BRN_WASTAGEQTY = CDbl(DirectCast(.Items(i).FindControl("txtWastageQty"), HtmlInputText).Value)
+                        Double.TryParse(DirectCast(.Items(i).FindControl("txtWastageQty"), HtmlInputText).Value, BloodRtn.BRN_WASTAGEQTY)
                     Else
                         BloodRtn.BRN_WASTAGEQTY = 0D
                     End If

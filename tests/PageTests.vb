@@ -55,5 +55,12 @@ Public Class PageTests
         _browser.Post(New Dictionary(Of String, String) From {{"btnSave", "Save[Alt + S]"}})
         Assert.Contains("ShowError('Error','Data Cannot Be Saved');", _browser.Html)
         Assert.Equal(1L, Database.Scalar("SELECT count(*) FROM bag_return"))
+
+        _browser.Post(New Dictionary(Of String, String) From {
+            {"rptReturnedBags$ctl02$cbSelRerturnBags", "on"}, {"rptReturnedBags$ctl02$cmbBagCondition", "SC"},
+            {"rptReturnedBags$ctl02$txtWastageQty", ""}, {"rptReturnedBags$ctl02$txtReturnedDate", "05/01/2026"},
+            {"btnSave", "Save[Alt + S]"}})
+        Assert.Contains("ShowError('Info','Data Successfully Saved');", _browser.Html)
+        Assert.Equal("0.00", Database.Scalar("SELECT wastage_qty::text FROM bag_return WHERE bag_no = 'BAG0002'"))
     End Sub
 End Class
