@@ -47,9 +47,9 @@ Public Class NS_BloodReturn
     Protected Sub btnSearchReturnedBags_Click(sender As Object, e As EventArgs) Handles btnSearchReturnedBags.Click
         ' The client sends the selected request code as the postback event argument, so it arrives
         ' in the same form field that any __doPostBack call fills.
-        Dim BP_CODE As String = Request.Form(postEventArgumentID)
+        Dim _brcode As String = Request.Form(postEventArgumentID)
         Dim dt As New DataTable
-        dt = _bloodReturnBLL.GetReturnBags(Request("Pt_No"), BP_CODE, Session("HoCode").ToString)
+        dt = _bloodReturnBLL.GetReturnBags(Request("Pt_No"), _brcode, Session("HoCode").ToString)
 
 
         If dt.Rows.Count > 0 Then
@@ -146,12 +146,12 @@ Public Class NS_BloodReturn
     ''' A DBNull date falls back to today. The invariant culture keeps the separators as slashes
     ''' whatever the server culture is.
     ''' </summary>
-    Protected Function DateCheck(ByVal FrDFate As Object) As String
-        If IsDBNull(FrDFate) = True Then
+    Protected Function DateCheck(ByVal dateValue As Object) As String
+        If IsDBNull(dateValue) = True Then
             Dim DateStr As String = DateTime.Now.Date.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
             DateCheck = DateStr
         Else
-            Dim DateStr As String = CDate(FrDFate).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
+            Dim DateStr As String = CDate(dateValue).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
             DateCheck = DateStr
         End If
         Return DateCheck
