@@ -29,7 +29,6 @@ Public Class NS_BloodReturn
 
         If IsPostBack = False Then
             LoadData()
-            Dim _ptNo As String = Request("Pt_No")
         End If
     End Sub
 
@@ -97,7 +96,7 @@ Public Class NS_BloodReturn
                     If DirectCast(.Items(i).FindControl("cmbBagCondition"), HtmlSelect).Value = "SC" Then
                         Double.TryParse(DirectCast(.Items(i).FindControl("txtWastageQty"), HtmlInputText).Value, BloodRtn.BRN_WASTAGEQTY)
                     Else
-                        BloodRtn.BRN_WASTAGEQTY = 0D
+                        BloodRtn.BRN_WASTAGEQTY = 0
                     End If
 
                     BloodRtn.BRC_REMARKS = DirectCast(.Items(i).FindControl("txtReturnRemarks"), TextBox).Text
@@ -148,13 +147,10 @@ Public Class NS_BloodReturn
     ''' </summary>
     Protected Function DateCheck(ByVal dateValue As Object) As String
         If IsDBNull(dateValue) = True Then
-            Dim DateStr As String = DateTime.Now.Date.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
-            DateCheck = DateStr
+            Return DateTime.Now.Date.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
         Else
-            Dim DateStr As String = CDate(dateValue).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
-            DateCheck = DateStr
+            Return CDate(dateValue).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
         End If
-        Return DateCheck
     End Function
 
     ''' <summary>
